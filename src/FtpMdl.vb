@@ -46,10 +46,10 @@ Module FtpMdl
                 While Not StResponseComandi.ToUpper Like "*LOGGED IN*" And Not StResponseComandi.ToUpper Like "*LOGGED-IN*" And Not StResponseComandi.ToUpper Like "*SUCCES*" And Not StResponseComandi.ToUpper Like "*OK.*" And StResponseComandi <> ""
                     ' Pumps UI messages until Timer moves past T, so the form stays responsive
                     ' between reads.
-                    T = Timer
+                    T = DateAndTime.Timer
                     Do
                         Application.DoEvents()
-                    Loop Until Timer > T
+                    Loop Until DateAndTime.Timer > T
                     SocketReceiveFromServer(SendSocketComandi, StResponseComandi, MilliTimeOut)
                     FtpLogRemoto("<- " & StResponseComandi)
                 End While
@@ -129,10 +129,10 @@ Module FtpMdl
         ' characters is passed to LIST as the path.
         If Op.ToUpper Like "DIR*" Then
 
-            T = Timer
+            T = DateAndTime.Timer
             Do
                 Application.DoEvents()
-            Loop Until Timer > T
+            Loop Until DateAndTime.Timer > T
 
             RicevutoSeNO = FtpEseguiComando("PASV", StRisposta, MilliTimeOut)
             'Se il server non prevede lo smanettamento, di sicuro è UNIX. Lo fanno loro lo smanettamento
