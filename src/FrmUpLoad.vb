@@ -366,10 +366,10 @@ Public Class FrmUpLoad
 		
 		AnnullaUnload = False
 		If LstProfili.Items.Count > 0 And CurrProfiloId >= 0 Then
-			' Reselecting the current profile runs LstProfili_SelectedIndexChanged, which asks to
-			' save pending edits. Choosing Cancel there sets AnnullaUnload and the close is
-			' cancelled.
-			LstProfili.SetSelected(CurrProfiloId, True)
+			' LstProfili_SelectedIndexChanged, run here for the current profile (the list raises no
+			' event for a selection that does not change), asks to save pending edits. Choosing
+			' Cancel there sets AnnullaUnload and the close is cancelled.
+			LstProfili_SelectedIndexChanged(LstProfili, EventArgs.Empty)
 			If AnnullaUnload = True Then
 				AnnullaUnload = False
 				e.Cancel = True
