@@ -110,7 +110,8 @@ Module FtpMdl
     ''' <summary>
     ''' Sends one command and sorts the reply code into failure (False), tolerated warning (True) or
     ''' success (True). "DIR path" becomes PASV plus LIST, and StRisposta receives the listing. DELE
-    ''' and RMD first check that the target exists. Commands not listed below are never sent.
+    ''' first checks that the target exists; RMD is always sent, as a folder to remove lists empty.
+    ''' Commands not listed below are never sent.
     ''' </summary>
     Friend Function FtpEseguiComando(ByVal Op As String, ByRef StRisposta As String, ByVal MilliTimeOut As Integer) As Boolean
         Dim IndTemp As Integer
@@ -184,7 +185,7 @@ Module FtpMdl
 
         End If
 
-        If Op.ToUpper Like "DELE*" Or Op.ToUpper Like "RMD*" Then
+        If Op.ToUpper Like "DELE*" Then
 
             ' The target is the text after the first space; for example, "DELE a.txt" gives
             ' "a.txt".
