@@ -481,6 +481,7 @@ Partial Class FrmUpLoad
 		Me.CmdUpload2.Size = New System.Drawing.Size(81, 25)
 		Me.CmdUpload2.TabIndex = 20
 		Me.CmdUpload2.Text = "Upload-Me!"
+		Me.CmdUpload2.Visible = False
 		'
 		'CmdChiudiLog
 		'

@@ -38,6 +38,7 @@ Public Class FrmUpLoad
 		AbilitaGUI(False)
 		MdlUtilGUI.AppDoEvents()
 		MdlErrore.ClearAllError()
+		CmdUpload2.Visible = False
 		EseguiUploadAutomatico1()
 		' CmdUpload2 is visible only when EseguiUploadAutomatico1 found changes. Without
 		' confirmation the upload follows at once; otherwise the user starts it with CmdUpload2.
