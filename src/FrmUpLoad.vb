@@ -322,9 +322,10 @@ Public Class FrmUpLoad
 			LstProfili.Items.Add(NewProfile.NomeProfilo)
 		End If
 		' This runs even when the name was left empty, so pending edits of the current profile
-		' stop counting as changed.
+		' stop counting as changed. Only a new profile is selected: with an empty name there may
+		' be no profile to select.
 		ProfiloChanged = False
-		LstProfili.SetSelected(CurrProfiloId, True)
+		If NewProfile.NomeProfilo <> "" Then LstProfili.SetSelected(CurrProfiloId, True)
 	End Sub
 
 	Private Sub CmdRimuovi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdRimuovi.Click
