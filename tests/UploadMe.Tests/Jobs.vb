@@ -36,16 +36,21 @@ Public Class Jobs
         Assert.Equal({"20", "mario", "ftp.example", "www"}, {F.TxtTimeout.Text, F.TxtUserName.Text, F.TxtURL.Text, F.TxtPathRemoto.Text})
     End Sub
 
-    <Fact>
-    Public Sub J2_AnalyseListsTheChangesAndSendsNothing()
-        Dim Local As String = Folders("j2")
+    ''' <summary>Local a.txt and sub/b.txt, remote old.txt, analysed with "Chiedi conferma" on.</summary>
+    Private Function Analysed(ByVal Name As String) As FrmUpLoad
+        Dim Local As String = Folders(Name)
         Put(Local, "a.txt", "nuovo")
         Put(Local, "sub/b.txt", "b")
-        File.WriteAllText(Remote("j2") & "/old.txt", "vecchio")
+        File.WriteAllText(Remote(Name) & "/old.txt", "vecchio")
         Dim F As FrmUpLoad = NewForm()
-        Connect(F, Local, "j2", Confirm:=True)
-
+        Connect(F, Local, Name, Confirm:=True)
         F.CmdUpload1.PerformClick()
+        Return F
+    End Function
+
+    <Fact>
+    Public Sub J2_AnalyseListsTheChangesAndSendsNothing()
+        Dim F As FrmUpLoad = Analysed("j2")
 
         Dim Log As String = F.TxtLogLocale.Text
         Assert.Contains("-> LIST www/j2/", Log)
@@ -59,13 +64,7 @@ Public Class Jobs
 
     <Fact>
     Public Sub J3_TransferSendsTheChangesAndWritesTheLog()
-        Dim Local As String = Folders("j3")
-        Put(Local, "a.txt", "nuovo")
-        Put(Local, "sub/b.txt", "b")
-        File.WriteAllText(Remote("j3") & "/old.txt", "vecchio")
-        Dim F As FrmUpLoad = NewForm()
-        Connect(F, Local, "j3", Confirm:=True)
-        F.CmdUpload1.PerformClick()
+        Dim F As FrmUpLoad = Analysed("j3")
 
         F.CmdUpload2.PerformClick()
 
