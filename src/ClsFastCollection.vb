@@ -52,15 +52,20 @@ Friend Class ClsFastCollection
             CurrItem = BaseRef.LastItem
             CurrItemId = BaseRef.ItemCount
 
+            If CurrItem Is Nothing Then
+                CurrItemId = -1
+                Return Nothing
+            End If
+
             Return CurrItem.ObjRef
 
         End Function
 
         Friend Function GetNext() As Object
 
-            ' A removed node is flagged IsInvalid. After a Remove, the next call restarts at the
-            ' first item instead of following the unlinked node.
-            If CurrItem.IsInvalid Then
+            ' A removed node is flagged IsInvalid. After a Remove, and with no position (before
+            ' GetFirst, after Reset or past the end), the next call starts at the first item.
+            If CurrItem Is Nothing OrElse CurrItem.IsInvalid Then
                 CurrItem = BaseRef.FirstItem
                 CurrItemId = 1
             Else
@@ -388,6 +393,7 @@ Friend Class ClsFastCollection
         ItemCount = 0
         FirstItem = Nothing
         LastItem = Nothing
+        PrvEnumerator.Reset()
 
     End Sub
 

@@ -69,9 +69,9 @@ Public Class FrmUpLoad
 	
 		TxtPathLocale.Text = MdlFile.AggiustaPath(TxtPathLocale.Text).TrimEnd("\".ToCharArray)
 		TxtPathRemoto.Text = MdlFile.AggiustaPath(TxtPathRemoto.Text).TrimEnd("\".ToCharArray)
-		' A timeout longer than two characters falls back to 15. The value is passed in
-		' milliseconds, so "30" becomes 30000.
-		If TxtTimeout.Text.Length > 2 Then TxtTimeout.Text = "15"
+		' A timeout longer than two characters, empty or not a number falls back to 15. The value
+		' is passed in milliseconds, so "30" becomes 30000.
+		If TxtTimeout.Text.Length > 2 Or Not IsNumeric(TxtTimeout.Text) Then TxtTimeout.Text = "15"
 		' A profile with no stored tree cannot be compared, so the read is forced without asking.
 		' An empty tree only prompts the user.
 		If RootRemota Is Nothing Then
@@ -120,6 +120,8 @@ Public Class FrmUpLoad
 				InterfacciaFtpMdl.FtpLogLocale("Lettura Directory OK.")
 			Else
 				InterfacciaFtpMdl.FtpLogLocale("--- Errore nella lettura della Directory remota! ---")
+				InterfacciaFtpMdl.FtpLogLocale("Chiudo la connessione.")
+				FtpMdl.FtpLogout(CInt(TxtTimeout.Text) * 1000)
 				Exit Sub
 			End If
 		End If
@@ -252,11 +254,11 @@ Public Class FrmUpLoad
 
 	Private Sub LstProfili_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LstProfili.SelectedIndexChanged
 		If LstProfili.Items.Count = 0 Or Annullando = True Then Exit Sub
-		If ProfiloChanged = True Then
+		If ProfiloChanged = True And CurrProfiloId >= 0 Then
 			Select Case MessageBox.Show("Il profilo corrente è cambiato: salvare i cambiamenti?", "Informazione", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
 			Case DialogResult.Yes
 				With VtrProfili(CurrProfiloId)
-					If TxtTimeout.Text.Length > 2 Then TxtTimeout.Text = "15"
+					If TxtTimeout.Text.Length > 2 Or Not IsNumeric(TxtTimeout.Text) Then TxtTimeout.Text = "15"
 					.TimeOut = CInt(TxtTimeout.Text)
 					.ForzaLettura = ChkForzaLettura.Checked
 					.HashEnable = ChkHashEnable.Checked
@@ -409,7 +411,7 @@ Public Class FrmUpLoad
 		Exit Sub
 ErrHandler:
 		MessageBox.Show(Err.Description, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-		UIFStream.Close()
+		If Not UIFStream Is Nothing Then UIFStream.Close()
 		' On any error the close is cancelled, so the profiles in memory stay available.
 		e.Cancel = True
 		Exit Sub
@@ -451,6 +453,7 @@ ErrHandler:
 		Dim Cmd As String
 		Cmd = ""
 		UIFStream = MdlUIF.OpenUIF(MdlFile.AppPath() & "UpLoad.UIF.ini", False, False)
+		If UIFStream Is Nothing Then Exit Sub
 		Do
 			MdlUIF.GetUIF(UIFStream, s, Cmd, "")
 			If s = "[Profilo]" Then

@@ -23,7 +23,7 @@ Module MdlFile
 
         St = St.Replace("\", "/")
 
-        If File.GetAttributes(St) And FileAttributes.Directory Then
+        If Directory.Exists(St) Then
             St = AggiustaPath(St)
         End If
 

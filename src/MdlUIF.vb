@@ -49,7 +49,7 @@ Module MdlUIF
 
             St = ""
             While Lung <> 0
-                FRead1(SrcFile, Dato)
+                If FRead1(SrcFile, Dato) = 0 Then Exit While
                 St = St & Chr(Dato)
                 Lung -= 1
             End While
@@ -59,7 +59,7 @@ Module MdlUIF
             Return False
         ElseIf InStr(1, St, "=") > 0 Then
             Nome = Trim(Microsoft.VisualBasic.Left(St, InStr(1, St, "=") - 1))
-            Valore = Trim(Mid(St, InStr(1, St, "=") + 1))
+            Valore = Mid(St, InStr(1, St, "=") + 2)
             If ScramblePassword <> "" Then DeScrambleUIF(Valore, ScramblePassword)
             Return False
         Else 'Stringa senza = . è una categoria
@@ -84,7 +84,7 @@ Module MdlUIF
 
         If InStr(1, St, "=") > 0 Then
             Nome = Trim(Microsoft.VisualBasic.Left(St, InStr(1, St, "=") - 1))
-            Valore = Trim(Mid(St, InStr(1, St, "=") + 1))
+            Valore = Mid(St, InStr(1, St, "=") + 2)
             If ScramblePassword <> "" Then DeScrambleUIF(Valore, ScramblePassword)
             Return False
         Else 'Stringa senza = . è una categoria
@@ -107,6 +107,7 @@ Module MdlUIF
         Dim FileOut As System.IO.FileStream
 
         FileOut = FOpen(FileName, False, False, False)
+        If FileOut Is Nothing Then Return Nothing
 
         If FileOut.Length = 0 Then
             Call SalvaVersioneUIF(FileOut)

@@ -9,7 +9,7 @@ Module MdlUtilGUI
     ''' </summary>
     Friend Function AppDoEvents() As Boolean
         Now = CLng(Microsoft.VisualBasic.DateAndTime.Timer * 1000)
-        If Now - Last > 300 Then
+        If Now - Last > 300 Or Now < Last Then
             Last = Now
             Application.DoEvents()
             Return True

@@ -84,7 +84,7 @@ Module UtilString
     ''' </summary>
     Friend Function RemoveLeadTrailQuotes(ByVal St As String) As String
         If St.Substring(0, 1) = Chr(34) Then
-            If St.Substring(St.Length - 1, 1) = Chr(34) Then
+            If St.Length > 1 AndAlso St.Substring(St.Length - 1, 1) = Chr(34) Then
                 Return St.Substring(1, St.Length - 2)
             Else
                 Return St.Substring(1, St.Length - 1)
@@ -114,11 +114,11 @@ Module UtilString
     Friend Function GetLine(ByRef St As String) As String
         Dim A As Integer = St.IndexOf(vbCr)
         Dim B As Integer = St.IndexOf(vbLf)
-        If (B < A) And (B > 0) Then A = B
+        If (B < A) And (B >= 0) Then A = B
 
         If A < 0 Then A = B
 
-        If A > 0 Then
+        If A >= 0 Then
             GetLine = St.Substring(0, A).Trim
             St = NoACapo(St.Substring(A + 1).Trim)
         Else

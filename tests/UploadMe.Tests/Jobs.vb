@@ -34,6 +34,19 @@ Public Class Jobs
         Assert.Equal({"sito"}, F.LstProfili.Items.Cast(Of String)())
         Assert.Equal(0, F.LstProfili.SelectedIndex)
         Assert.Equal({"20", "mario", "ftp.example", "www"}, {F.TxtTimeout.Text, F.TxtUserName.Text, F.TxtURL.Text, F.TxtPathRemoto.Text})
+
+        ' An UpLoad.UIF.ini that another program holds open starts the window with no profiles.
+        Dim Failures As New List(Of Exception)
+        Dim Record As Threading.ThreadExceptionEventHandler = Sub(Sender, E) Failures.Add(E.Exception)
+        AddHandler Application.ThreadException, Record
+        Using File.Open(IniFile, FileMode.Open, FileAccess.Read, FileShare.None)
+            UploadMe.My.MyProject.Forms.FrmUpLoad = Nothing
+            F = DirectCast(New Start().MainWindow(), FrmUpLoad)
+            F.Show()
+        End Using
+        RemoveHandler Application.ThreadException, Record
+        Assert.Empty(Failures)
+        Assert.Empty(F.LstProfili.Items)
     End Sub
 
     ''' <summary>Local a.txt and sub/b.txt, remote old.txt, analysed with "Chiedi conferma" on.</summary>
@@ -44,6 +57,7 @@ Public Class Jobs
         File.WriteAllText(Remote(Name) & "/old.txt", "vecchio")
         Dim F As FrmUpLoad = NewForm()
         Connect(F, Local, Name, Confirm:=True)
+        F.TxtTimeout.Text = ""
         F.CmdUpload1.PerformClick()
         Return F
     End Function
@@ -59,6 +73,7 @@ Public Class Jobs
         Assert.Contains("Aggiungi:" & vbTab & "sub/b.txt", Log)
         Assert.Contains("Rimuovi:" & vbTab & "old.txt", Log)
         Assert.True(F.FrLog.Visible And F.CmdUpload2.Visible)
+        Assert.Equal("15", F.TxtTimeout.Text)
         Assert.Equal({"old.txt"}, Directory.GetFileSystemEntries(Remote("j2")).Select(AddressOf Path.GetFileName))
     End Sub
 
@@ -129,6 +144,14 @@ Public Class Jobs
         End Using
         Assert.Equal({"uno"}, F.LstProfili.Items.Cast(Of String)())
         Assert.Equal("", F.TxtURL.Text)
+
+        ' With no current profile left, edits are not offered for saving.
+        F.TxtURL.Text = "tre.example"
+        Using D As New Dialogs(Dialogs.Press("Yes"))
+            F.LstProfili.SelectedIndex = 0
+            Assert.Empty(D.Seen)
+        End Using
+        Assert.Equal("uno.example", F.TxtURL.Text)
     End Sub
 
     <Fact>

@@ -60,7 +60,7 @@ Public Class Rules
     <Fact>
     Public Sub ProfileFileKeepsShortLongAndScrambledValuesAndTheRemoteTree()
         Dim Ini As FileStream = MdlUIF.OpenUIF(IniFile, True, False)
-        MdlUIF.SalvaVoceUIF(Ini, "Corto", "valore")
+        MdlUIF.SalvaVoceUIF(Ini, "Corto", " valore ")
         MdlUIF.SalvaVoceUIF(Ini, "Lungo", ChrW(0) & "a" & ChrW(1) & "b")
         MdlUIF.SalvaVoceUIF(Ini, "Segreto", "upload", "chiave")
         Ini.Close()
@@ -74,7 +74,7 @@ Public Class Rules
             Read.Add(Name & "=" & Value)
         Next
         Ini.Close()
-        Assert.Equal({"Corto=valore", "Lungo=" & ChrW(0) & "a" & ChrW(1) & "b", "Segreto=upload"}, Read)
+        Assert.Equal({"Corto= valore ", "Lungo=" & ChrW(0) & "a" & ChrW(1) & "b", "Segreto=upload"}, Read)
 
         Ini = MdlUIF.OpenUIF(IniFile, True, False)
         MdlUIF.SalvaSezioneUIF(Ini, "Profilo")
