@@ -186,10 +186,11 @@ Class ClsDirectory
         StMese = StData.Substring(7).Trim
         Dim Anno As Integer
         Dim OraMin As String
-        ' A colon means the listing gives a time instead of a year, so the current year is used.
-        ' For example "Mar  7 14:05" gives month 3, day 7, time 14:05.
+        ' A colon means the listing gives a time instead of a year: the date lies in the last months,
+        ' so a month later than the current one belongs to last year. For example "Mar  7 14:05"
+        ' gives month 3, day 7, time 14:05.
         If StMese.IndexOf(":") > 0 Then
-            Anno = Now.Year
+            Anno = If(Mese > Now.Month, Now.Year - 1, Now.Year)
             OraMin = StMese
         Else
             Anno = UtilString.String2Num(StMese)

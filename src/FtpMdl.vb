@@ -44,12 +44,12 @@ Module FtpMdl
                 ' The server may send more reply lines after 230. Reading continues until a reply
                 ' carries login-confirmation text or a read comes back empty.
                 While Not StResponseComandi.ToUpper Like "*LOGGED IN*" And Not StResponseComandi.ToUpper Like "*LOGGED-IN*" And Not StResponseComandi.ToUpper Like "*SUCCES*" And Not StResponseComandi.ToUpper Like "*OK.*" And StResponseComandi <> ""
-                    ' Pumps UI messages until Timer moves past T, so the form stays responsive
-                    ' between reads.
+                    ' Pumps UI messages until Timer moves on from T (also when it wraps at
+                    ' midnight), so the form stays responsive between reads.
                     T = DateAndTime.Timer
                     Do
                         Application.DoEvents()
-                    Loop Until DateAndTime.Timer > T
+                    Loop Until DateAndTime.Timer <> T
                     SocketReceiveFromServer(SendSocketComandi, StResponseComandi, MilliTimeOut)
                     FtpLogRemoto("<- " & StResponseComandi)
                 End While
@@ -133,7 +133,7 @@ Module FtpMdl
             T = DateAndTime.Timer
             Do
                 Application.DoEvents()
-            Loop Until DateAndTime.Timer > T
+            Loop Until DateAndTime.Timer <> T
 
             RicevutoSeNO = FtpEseguiComando("PASV", StRisposta, MilliTimeOut)
             'Se il server non prevede lo smanettamento, di sicuro è UNIX. Lo fanno loro lo smanettamento

@@ -299,7 +299,7 @@ Module MdlDirectoryFtp
         'Apre lo stream.
         Dim ReadStream As System.IO.FileStream
         Try
-            ReadStream = New System.IO.FileStream(FileName, IO.FileMode.Open)
+            ReadStream = New System.IO.FileStream(FileName, IO.FileMode.Open, IO.FileAccess.Read)
         Catch
             Return Nothing
         End Try

@@ -51,6 +51,7 @@ Module UtilString
     Friend Function ByteArray2String(ByVal ArrayInput() As Byte, Optional ByVal MaxNumByte As Integer = -1) As String
         If ArrayInput Is Nothing Then Return ""
         If MaxNumByte = -1 Then MaxNumByte = ArrayInput.Length
+        If MaxNumByte <= 0 Then Return ""
         Dim St1 As String = ""
         Dim A As Byte
         For Each A In ArrayInput
@@ -68,6 +69,7 @@ Module UtilString
     Friend Function ByteArray2Hex(ByVal ArrayInput() As Byte, Optional ByVal MaxNumByte As Integer = -1) As String
         If ArrayInput Is Nothing Then Return ""
         If MaxNumByte = -1 Then MaxNumByte = ArrayInput.Length
+        If MaxNumByte <= 0 Then Return ""
         Dim StRis As String = ""
         Dim A As Byte
         For Each A In ArrayInput

@@ -101,7 +101,10 @@ Public Class Jobs
         Connect(F, Local, "j4")
         F.ChkHashEnable.Checked = True
 
-        F.CmdUpload1.PerformClick()
+        ' Another program reading a.txt does not keep its hash from being taken.
+        Using File.Open(Local & "/a.txt", FileMode.Open, FileAccess.Read, FileShare.Read)
+            F.CmdUpload1.PerformClick()
+        End Using
         Assert.Contains("a.txt (crea hash)", F.TxtLogLocale.Text)
 
         Put(Local, "a.txt", "due")

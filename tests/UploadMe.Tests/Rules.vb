@@ -9,15 +9,16 @@ Public Class Rules
         D.AddFiles("total 12" & vbCrLf &
                    "drwxr-xr-x    2 0        0            4096 Dec 16 12:40 ." & vbCrLf &
                    "drwxr-xr-x    5 0        0            4096 Dec 16 12:40 .." & vbCrLf &
-                   "drwxr-xr-x    2 0        0            4096 Mar 07 14:05 sub dir" & vbCrLf &
-                   "-rw-r--r--    1 1001     1001           12 Mar 07 14:05 a b.txt" & vbCrLf &
+                   "drwxr-xr-x    2 0        0            4096 Dec 07 14:05 sub dir" & vbCrLf &
+                   "-rw-r--r--    1 1001     1001           12 Dec 07 14:05 a b.txt" & vbCrLf &
                    "-rw-r--r--    1 1001     1001      1234567 Jan 01  2020 old.txt" & vbCrLf)
 
         Assert.Equal({"sub dir"}, D.ClDirs.Cast(Of ClsDirectory)().Select(Function(X) X.Name))
         Dim Files As List(Of ClsDirectory.RecFile) = D.ClListaFiles.Cast(Of ClsDirectory.RecFile)().ToList()
         Assert.Equal({"a b.txt", "old.txt"}, Files.Select(Function(X) X.Nome))
         Assert.Equal({12L, 1234567L}, Files.Select(Function(X) X.Dimensione))
-        Assert.Equal({New Date(Now.Year, 3, 7, 14, 5, 0), New Date(2020, 1, 1)}, Files.Select(Function(X) X.Data))
+        ' A time instead of a year means the last months: December is last year's until December.
+        Assert.Equal({New Date(If(Now.Month < 12, Now.Year - 1, Now.Year), 12, 7, 14, 5, 0), New Date(2020, 1, 1)}, Files.Select(Function(X) X.Data))
     End Sub
 
     <Fact>
@@ -114,6 +115,9 @@ Public Class Rules
         Assert.Contains("Directory non esistente: ""RMD www/nessuna""", MdlErrore.GetAndResetWarning())
         Assert.False(FtpMdl.FtpEseguiComando("STOR www/senza-pasv.txt", Nothing, 5000))
         Assert.Contains("Codice di risposta non riconosciuto: ""425", MdlErrore.GetAndResetErrore())
+        Dim Listing As String = Nothing
+        Assert.True(FtpMdl.FtpEseguiComando("DIR www/nessuna", Listing, 5000))
+        Assert.Equal("", Listing)
         FtpMdl.FtpLogout(5000)
     End Sub
 
