@@ -29,7 +29,6 @@ Module MdlDirectoryFtp
         AppDoEvents()
 
         'Ricorre nelle directory.
-        Const RitornoOk As Boolean = True
         For Each SottoDir As ClsDirectory In Radice.ClDirs
             'Il nome della directory è preceduto dal percorso completo.
             If StPath = "" Then
@@ -40,7 +39,7 @@ Module MdlDirectoryFtp
         Next
         ' A subfolder that cannot be listed only logs a warning. The recursive results are
         ' ignored, and the caller still gets True.
-        Return RitornoOk
+        Return True
     End Function
 
     'Scanna la directory locale e riempe la struttura dati Directory
@@ -57,19 +56,19 @@ Module MdlDirectoryFtp
                     'Controlla se è una directory o un file
                     If (GetAttr(Path & Nome) And FileAttribute.Directory) <> 0 Then
                         'Crea una nuova directory
-                        Dim Subcd As New ClsDirectory
-                        Subcd.Name = Nome
+                        Dim SubDir As New ClsDirectory
+                        SubDir.Name = Nome
                         'Crea le sottodirectory.
-                        Radice.ClDirs.Add(Subcd)
-                        Subcd = Nothing
+                        Radice.ClDirs.Add(SubDir)
+                        SubDir = Nothing
                     Else
                         Dim InfFile As New ClsDirectory.RecFile
-                        Dim StFileInfo As New System.IO.FileInfo(Path & Nome)
+                        Dim InfoFile As New System.IO.FileInfo(Path & Nome)
                         InfFile.Nome = Nome
-                        InfFile.Data = StFileInfo.LastWriteTime
+                        InfFile.Data = InfoFile.LastWriteTime
                         InfFile.Dimensione = FileLen(Path & Nome)
                         InfFile.Archive = 0
-                        If ((StFileInfo.Attributes) And (IO.FileAttributes.Archive)) = IO.FileAttributes.Archive Then InfFile.Archive = 1
+                        If ((InfoFile.Attributes) And (IO.FileAttributes.Archive)) = IO.FileAttributes.Archive Then InfFile.Archive = 1
                         Radice.ClListaFiles.Add(InfFile) 'Quando è files lo aggiunge alla struttura.
                     End If
                 End If
@@ -141,14 +140,14 @@ Module MdlDirectoryFtp
         ' Subfolders are handled before this folder's files, and the RimuoviDirectory entry comes
         ' last. A remote folder is therefore emptied, deepest level first, before its own RMD is
         ' sent.
-        For Each FileTmp As ClsDirectory In DirRemota.ClDirs
+        For Each SottoDirRemota As ClsDirectory In DirRemota.ClDirs
             ' Names starting with "." are skipped together with their whole subtree, which also
             ' covers "." and "..". Names must not be empty.
-            If FileTmp.Name.Substring(0, 1) = "." Then
-                FtpLogRemoto("Ignora:" & vbTab & ViewPath & FileTmp.Name)
+            If SottoDirRemota.Name.Substring(0, 1) = "." Then
+                FtpLogRemoto("Ignora:" & vbTab & ViewPath & SottoDirRemota.Name)
             Else
                 'Per le directory le confronta ricorsivamente.
-                ConfrontaRemotaLocale(DirLocale.GetDir(FileTmp.Name), FileTmp, ViewPath & FileTmp.Name & "/")
+                ConfrontaRemotaLocale(DirLocale.GetDir(SottoDirRemota.Name), SottoDirRemota, ViewPath & SottoDirRemota.Name & "/")
             End If
         Next
         For Each RecFileRemoto In DirRemota.ClListaFiles
@@ -220,12 +219,12 @@ Module MdlDirectoryFtp
                         Else
                             'Ora la data: cambiano i secondi (pare che il server usi interi invece che float).
                             'Aggiunge un secondo di errore.
-                            Dim DiffMillisec As System.TimeSpan = InfFileLocali.Data.Subtract(InfFileRemoto.Data)
+                            Dim DiffData As System.TimeSpan = InfFileLocali.Data.Subtract(InfFileRemoto.Data)
                             ' Only a local copy newer by more than one second counts, and a local
                             ' file older than the remote one never triggers here. Local 10:00:01.6
                             ' against remote 10:00:00 gives 1.6 s and is re-sent; 10:00:00.9 gives
                             ' 0.9 s and is not.
-                            If DiffMillisec.TotalSeconds > 1 Then
+                            If DiffData.TotalSeconds > 1 Then
                                 'Il file si è modificato: lo ricopia.
                                 ClModifiche.Add("ModificaFile: " & (ViewPath & RecFileLocale.Nome).Replace(" ", ReplaceSpazio))
                                 FtpLogRemoto("Modifica:" & vbTab & ViewPath & RecFileLocale.Nome & " (diff date)(size locale " & InfFileLocali.Dimensione & ", size remota " & InfFileRemoto.Dimensione & ", data locale " & InfFileLocali.Data.ToString & ", data remota " & InfFileRemoto.Data.ToString & ")")
@@ -261,26 +260,26 @@ Module MdlDirectoryFtp
         Next
 
         'Verifica che tutte le cartelle locali siano presenti nella directory remota (se esiste)
-        For Each Dirlocale_ As ClsDirectory In DirLocale.ClDirs
-            If Dirlocale_.Name.Substring(0, 1) = "." Then
-                FtpLogRemoto("Ignora:" & vbTab & ViewPath & Dirlocale_.Name)
+        For Each SottoDirLocale As ClsDirectory In DirLocale.ClDirs
+            If SottoDirLocale.Name.Substring(0, 1) = "." Then
+                FtpLogRemoto("Ignora:" & vbTab & ViewPath & SottoDirLocale.Name)
             Else
                 'Se lo stadio a monte non esiste è necessario ricorrere sia per le sottodirectory che per i files.
                 If DirRemota Is Nothing Then
-                    ClModifiche.Add("AggiungiDirectory: " & (ViewPath & Dirlocale_.Name).Replace(" ", ReplaceSpazio))
-                    FtpLogRemoto("Directory:" & vbTab & ViewPath & Dirlocale_.Name & "/")
+                    ClModifiche.Add("AggiungiDirectory: " & (ViewPath & SottoDirLocale.Name).Replace(" ", ReplaceSpazio))
+                    FtpLogRemoto("Directory:" & vbTab & ViewPath & SottoDirLocale.Name & "/")
                     'Ricorre con la directory spuria.
-                    ConfrontaLocaleRemota(Dirlocale_, Nothing, ViewPath & Dirlocale_.Name & "/", FullPath & Dirlocale_.Name & "/")
+                    ConfrontaLocaleRemota(SottoDirLocale, Nothing, ViewPath & SottoDirLocale.Name & "/", FullPath & SottoDirLocale.Name & "/")
                 Else
                     'Se lo stadio a monte esiste ma questa directory no.
-                    If Not DirRemota.DirExist(Dirlocale_.Name) Then
-                        ClModifiche.Add("AggiungiDirectory: " & (ViewPath & Dirlocale_.Name).Replace(" ", ReplaceSpazio))
-                        FtpLogRemoto("Directory:" & vbTab & ViewPath & Dirlocale_.Name & "/")
+                    If Not DirRemota.DirExist(SottoDirLocale.Name) Then
+                        ClModifiche.Add("AggiungiDirectory: " & (ViewPath & SottoDirLocale.Name).Replace(" ", ReplaceSpazio))
+                        FtpLogRemoto("Directory:" & vbTab & ViewPath & SottoDirLocale.Name & "/")
                         'Ricorre con la directory spuria.
-                        ConfrontaLocaleRemota(Dirlocale_, DirRemota.GetDir(Dirlocale_.Name), ViewPath & Dirlocale_.Name & "/", FullPath & Dirlocale_.Name & "/")
+                        ConfrontaLocaleRemota(SottoDirLocale, DirRemota.GetDir(SottoDirLocale.Name), ViewPath & SottoDirLocale.Name & "/", FullPath & SottoDirLocale.Name & "/")
                     Else
                         'Se lo stadio a monte esiste e anche questa directory.
-                        ConfrontaLocaleRemota(Dirlocale_, DirRemota.GetDir(Dirlocale_.Name), ViewPath & Dirlocale_.Name & "/", FullPath & Dirlocale_.Name & "/")
+                        ConfrontaLocaleRemota(SottoDirLocale, DirRemota.GetDir(SottoDirLocale.Name), ViewPath & SottoDirLocale.Name & "/", FullPath & SottoDirLocale.Name & "/")
                     End If
                 End If
             End If
@@ -335,7 +334,7 @@ Module MdlDirectoryFtp
         End If
 
         'Ora Effettua le modifiche alla struttura ed ai files remoti.
-        Dim IdxcD As Integer
+        Dim Idx As Integer
         Dim Ris As Boolean = True
 
         'Effettua tutte le operazioni.
@@ -404,7 +403,7 @@ Module MdlDirectoryFtp
                         'Va a recuperare il link nella directory corretta: aggiorna le informazioni nel contenitore remoto
                         'Aquisendo le informazioni dalla struttura locale.
                         DirCorrente = RootRemota
-                        Dim DirPrimaIt1 As ClsDirectory = RootLocale
+                        Dim DirLocaleCorrente As ClsDirectory = RootLocale
 
                         'Determina il nome del file da creare.
                         nomeNuovo = Mid(StTmp, InStr(1, StTmp, " ") + 1)
@@ -414,29 +413,29 @@ Module MdlDirectoryFtp
                             DirBack = DirCorrente
 
                             'Funzione che esplode il path della directory.
-                            Dim StNomeDir1 As String = GetFirstWordDirectory(nomeNuovo)
+                            Dim StNomeDir As String = GetFirstWordDirectory(nomeNuovo)
 
-                            DirCorrente = DirCorrente.GetDir(StNomeDir1)
+                            DirCorrente = DirCorrente.GetDir(StNomeDir)
 
                             If Not (DirCorrente Is Nothing) Then
-                                DirPrimaIt1 = DirPrimaIt1.GetDir(StNomeDir1)
+                                DirLocaleCorrente = DirLocaleCorrente.GetDir(StNomeDir)
                             End If
                         Loop Until DirCorrente Is Nothing
 
                         DirCorrente = DirBack
 
-                        ' ClListaFiles is indexed from 1 to Count. IdxcD = -1 marks the old record
+                        ' ClListaFiles is indexed from 1 to Count. Idx = -1 marks the old record
                         ' as found and removed.
-                        IdxcD = 1
-                        Do Until IdxcD < 0 Or IdxcD > DirCorrente.ClListaFiles.Count
-                            If nomeNuovo.ToUpper = CType(DirCorrente.ClListaFiles.Item(IdxcD), ClsDirectory.RecFile).Nome.ToUpper Then
-                                DirCorrente.ClListaFiles.Remove(IdxcD)
-                                IdxcD = -1
+                        Idx = 1
+                        Do Until Idx < 0 Or Idx > DirCorrente.ClListaFiles.Count
+                            If nomeNuovo.ToUpper = CType(DirCorrente.ClListaFiles.Item(Idx), ClsDirectory.RecFile).Nome.ToUpper Then
+                                DirCorrente.ClListaFiles.Remove(Idx)
+                                Idx = -1
                             Else
-                                IdxcD += 1
+                                Idx += 1
                             End If
                         Loop
-                        If IdxcD <> -1 Then
+                        If Idx <> -1 Then
                             AppendWarning("Impossibile trovare nelle strutture interne '" & nomeNuovo & "'")
                             FtpLogRemoto("Impossibile trovare nelle strutture interne '" & nomeNuovo & "'")
                         End If
@@ -444,14 +443,14 @@ Module MdlDirectoryFtp
                         ' The new remote record copies date, size and archive flag from the local
                         ' record and stores the hash of the uploaded file. The next comparison
                         ' then sees both sides as equal.
-                        Dim nomeNuovoFile As New ClsDirectory.RecFile
-                        nomeNuovoFile.Nome = nomeNuovo
-                        nomeNuovoFile.Data = DirPrimaIt1.GetFileStruct(nomeNuovo).Data
-                        nomeNuovoFile.Dimensione = DirPrimaIt1.GetFileStruct(nomeNuovo).Dimensione
-                        nomeNuovoFile.Archive = DirPrimaIt1.GetFileStruct(nomeNuovo).Archive
-                        nomeNuovoFile.Hash = GetFileHash(BasePath & "/" & StTmp.Substring(StTmp.IndexOf(" ") + 1))
+                        Dim RecNuovoFile As New ClsDirectory.RecFile
+                        RecNuovoFile.Nome = nomeNuovo
+                        RecNuovoFile.Data = DirLocaleCorrente.GetFileStruct(nomeNuovo).Data
+                        RecNuovoFile.Dimensione = DirLocaleCorrente.GetFileStruct(nomeNuovo).Dimensione
+                        RecNuovoFile.Archive = DirLocaleCorrente.GetFileStruct(nomeNuovo).Archive
+                        RecNuovoFile.Hash = GetFileHash(BasePath & "/" & StTmp.Substring(StTmp.IndexOf(" ") + 1))
 
-                        DirCorrente.ClListaFiles.Add(nomeNuovoFile)
+                        DirCorrente.ClListaFiles.Add(RecNuovoFile)
                         ProfiloChanged = True
                     End If
 
@@ -515,18 +514,18 @@ Module MdlDirectoryFtp
 
                     'Qualora il file esista deve cancellarlo.
                     'Va a recuperare il link nella directory corretta: cancella l'elemento dalla lista remota.
-                    IdxcD = 1
-                    Do Until IdxcD < 0 Or IdxcD > DirCorrente.ClListaFiles.Count
-                        If nomeNuovo.ToUpper = CType(DirCorrente.ClListaFiles.Item(IdxcD), ClsDirectory.RecFile).Nome.ToUpper Then
-                            DirCorrente.ClListaFiles.Remove(IdxcD)
+                    Idx = 1
+                    Do Until Idx < 0 Or Idx > DirCorrente.ClListaFiles.Count
+                        If nomeNuovo.ToUpper = CType(DirCorrente.ClListaFiles.Item(Idx), ClsDirectory.RecFile).Nome.ToUpper Then
+                            DirCorrente.ClListaFiles.Remove(Idx)
 
-                            IdxcD = -1
+                            Idx = -1
                             ProfiloChanged = True
                         Else
-                            IdxcD += 1
+                            Idx += 1
                         End If
                     Loop
-                    If IdxcD <> -1 Then
+                    If Idx <> -1 Then
                         AppendWarning("Impossibile trovare nelle strutture interne '" & nomeNuovo & "'")
                         FtpLogRemoto("Impossibile trovare nelle strutture interne '" & nomeNuovo & "'")
                     End If
@@ -540,28 +539,28 @@ Module MdlDirectoryFtp
                 If Ris Then
                     DirBack = RootRemota
                     Dim DirDaCanc As String = StTmp.Substring(StTmp.IndexOf(" ") + 1).ToUpper
-                    IdxcD = 1
-                    Do Until IdxcD < 0 Or IdxcD > DirBack.ClDirs.Count
+                    Idx = 1
+                    Do Until Idx < 0 Or Idx > DirBack.ClDirs.Count
                         ' Walks the remote tree one path segment at a time, uppercasing both sides
                         ' so case is ignored. The path must end with "/", as ConfrontaRemotaLocale
                         ' builds it. "IMG/OLD/" matches "IMG" and leaves "OLD/", then descends,
                         ' matches "OLD", leaves "" and removes that node. Without the trailing
                         ' slash IndexOf gives -1 and Substring cannot take the segment.
-                        If DirDaCanc.Substring(0, DirDaCanc.IndexOf("/")) = CType(DirBack.ClDirs.Item(IdxcD), ClsDirectory).Name.ToUpper Then
+                        If DirDaCanc.Substring(0, DirDaCanc.IndexOf("/")) = CType(DirBack.ClDirs.Item(Idx), ClsDirectory).Name.ToUpper Then
                             DirDaCanc = DirDaCanc.Substring(DirDaCanc.IndexOf("/") + 1)
                             If DirDaCanc = "" Then
-                                DirBack.ClDirs.Remove(IdxcD)
-                                IdxcD = -1
+                                DirBack.ClDirs.Remove(Idx)
+                                Idx = -1
                             Else
-                                DirBack = CType(DirBack.ClDirs.Item(IdxcD), ClsDirectory)
-                                IdxcD = 1
+                                DirBack = CType(DirBack.ClDirs.Item(Idx), ClsDirectory)
+                                Idx = 1
                             End If
                         Else
                             'Incrementa una sola volta! (NON DI TUTTO IL VALORE DELLE DIR RETROSTANTI!)
-                            IdxcD += 1
+                            Idx += 1
                         End If
                     Loop
-                    If IdxcD <> -1 Then
+                    If Idx <> -1 Then
                         AppendWarning("Impossibile trovare nelle strutture interne '" & DirDaCanc & "'")
                         FtpLogRemoto("Impossibile trovare nelle strutture interne '" & DirDaCanc & "'")
                     End If
