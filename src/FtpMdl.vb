@@ -115,14 +115,14 @@ Module FtpMdl
     ''' </summary>
     Friend Function FtpEseguiComando(ByVal Op As String, ByRef StRisposta As String, ByVal MilliTimeOut As Integer) As Boolean
         Dim IndTemp As Integer
-        Dim RichListT As String
-        Dim PorTa As Integer
+        Dim StLista As String
+        Dim Porta As Integer
         Dim Host As String
         Dim T As Double
         Dim ControlloNoErr As New ClsFastCollection
         Dim ControlloWarning As New ClsFastCollection
         Dim ControlloErr As New ClsFastCollection
-        Dim RicevutoSeNO As Boolean
+        Dim PassivoOk As Boolean
         Dim StFormattata As String
         Dim StTemp As String
 
@@ -135,26 +135,26 @@ Module FtpMdl
                 Application.DoEvents()
             Loop Until DateAndTime.Timer <> T
 
-            RicevutoSeNO = FtpEseguiComando("PASV", StRisposta, MilliTimeOut)
+            PassivoOk = FtpEseguiComando("PASV", StRisposta, MilliTimeOut)
             'Se il server non prevede lo smanettamento, di sicuro è UNIX. Lo fanno loro lo smanettamento
             'In questo modo evitiamo di sbattere la botte per trovare la corretta descrizione della response
-            If Not RicevutoSeNO Then
-                RicevutoSeNO = FtpEseguiComando("PASSIVE", StRisposta, MilliTimeOut)
+            If Not PassivoOk Then
+                PassivoOk = FtpEseguiComando("PASSIVE", StRisposta, MilliTimeOut)
             End If
 
-            If RicevutoSeNO Then
+            If PassivoOk Then
                 StResponseComandi = ""
                 If Not FtpEseguiComando("LIST " & Op.Substring(4).Trim(), StResponseComandi, MilliTimeOut) Then
                     AppendErrore("Errore nell'esecuzione del comando 'LIST " & Op.Substring(4).Trim() & "'")
                     Return False
                 End If
-                RichListT = ""
+                StLista = ""
                 ' The listing is a single read from the data socket, bounded by MilliTimeOut. The
                 ' data socket is closed afterwards and is not reused.
-                SocketReceiveFromServer(SendSocketData, RichListT, MilliTimeOut)
+                SocketReceiveFromServer(SendSocketData, StLista, MilliTimeOut)
                 SendSocketData.Close()
-                FtpLogRemoto("D< " & RichListT)
-                StRisposta = RichListT
+                FtpLogRemoto("D< " & StLista)
+                StRisposta = StLista
 
                 'Riceve il "codice 226" sulla porta 21
                 GetLine(StResponseComandi)
@@ -175,7 +175,7 @@ Module FtpMdl
 
                 If StResponseComandi = "" Then Return False
 
-                StRisposta = RichListT
+                StRisposta = StLista
             Else
                 AppendErrore("Errore nell'esecuzione del comando PASV")
                 Return False
@@ -375,21 +375,21 @@ Module FtpMdl
             StFormattata = Mid$(StFormattata, IndTemp + 1)
             IndTemp = Integer.Parse(StFormattata.Substring(0, StFormattata.IndexOf(",")))
             StFormattata = Mid$(StFormattata, InStr(1, StFormattata, ",") + 1)
-            PorTa = IndTemp * 256 + Integer.Parse(StFormattata.Substring(0, StFormattata.IndexOf(")")))
+            Porta = IndTemp * 256 + Integer.Parse(StFormattata.Substring(0, StFormattata.IndexOf(")")))
 
             'Il canale dati si apre verso lo stesso server della connessione comandi
             With CType(SendSocketComandi.RemoteEndPoint, IPEndPoint).Address
                 Host = If(.IsIPv4MappedToIPv6, .MapToIPv4().ToString(), .ToString())
             End With
 
-            FtpLogRemoto(":  Aggancio alla porta " & PorTa)
+            FtpLogRemoto(":  Aggancio alla porta " & Porta)
 
             ' SendSocketData stays open after this call returns, for the LIST or STOR transfer
             ' that follows.
-            SendSocketData = SocketConnectToServer(Host, PorTa)
+            SendSocketData = SocketConnectToServer(Host, Porta)
             If SendSocketData Is Nothing Then
-                AppendErrore("Errore nella connessione alla porta " & Host & ":" & PorTa)
-                FtpLogRemoto("Errore nella connessione alla porta " & Host & ":" & PorTa)
+                AppendErrore("Errore nella connessione alla porta " & Host & ":" & Porta)
+                FtpLogRemoto("Errore nella connessione alla porta " & Host & ":" & Porta)
                 Return False
             End If
 
