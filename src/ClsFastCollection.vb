@@ -89,7 +89,7 @@ Friend Class ClsFastCollection
         Default Friend ReadOnly Property GetNodoId(ByVal ItemId As Integer) As PrvNodo
             Get
 
-                Dim NeworkCount As Integer, NewPrevCount As Integer
+                Dim NewLastCount As Integer, NewPrevCount As Integer
 
                 If CurrItem Is Nothing Then
                     CurrItem = BaseRef.FirstItem
@@ -109,16 +109,16 @@ Friend Class ClsFastCollection
                     End If
                 End If
 
-                NeworkCount = BaseRef.ItemCount - ItemId
+                NewLastCount = BaseRef.ItemCount - ItemId
                 NewPrevCount = Math.Abs(ItemId - CurrItemId)
 
 
-                ' Choose the shortest walk. ItemId is the distance from the front, NeworkCount
+                ' Choose the shortest walk. ItemId is the distance from the front, NewLastCount
                 ' from the back, NewPrevCount from the saved cursor. With 100 items, cursor at 50
                 ' and ItemId 55, these are 55, 45 and 5, so the walk goes 5 steps forward from the
                 ' cursor. With ItemId 3 they are 3, 97 and 47, so it walks from the front.
                 If ItemId < NewPrevCount Then
-                    If ItemId < NeworkCount Then
+                    If ItemId < NewLastCount Then
 
                         CurrItem = BaseRef.FirstItem
                         CurrItemId = 1
@@ -150,7 +150,7 @@ Friend Class ClsFastCollection
 
                     End If
                 Else
-                    If NewPrevCount < NeworkCount Then
+                    If NewPrevCount < NewLastCount Then
 
                         If CurrItemId < ItemId Then
 
@@ -366,8 +366,6 @@ Friend Class ClsFastCollection
         PrvEnumerator.Reset()
         PrvEnumerator.MoveNext()
 
-        Dim X As Integer = 1
-
         ' Stepping is done by the shared enumerator. It is reset first, so the search always
         ' starts at the front.
         Do
@@ -382,8 +380,6 @@ Friend Class ClsFastCollection
                 ItemCount = ItemCount - 1
                 Exit Sub
             End If
-            Nodo = Nodo.NextNodo
-            X = X + 1
         Loop While PrvEnumerator.MoveNext()
 
     End Sub
@@ -416,15 +412,11 @@ Friend Class ClsFastCollection
             PrvEnumerator.Reset()
             PrvEnumerator.MoveNext()
 
-            Dim X As Integer = 1
-
             Do
                 Dim Nodo As PrvNodo = PrvEnumerator.CurrNodo
                 If Nodo.KeyString = Key Then
                     Return PrvEnumerator.CurrNodo.ObjRef
                 End If
-                Nodo = Nodo.NextNodo
-                X = X + 1
             Loop While PrvEnumerator.MoveNext()
 
             Return Nothing
@@ -438,15 +430,11 @@ Friend Class ClsFastCollection
         PrvEnumerator.Reset()
         PrvEnumerator.MoveNext()
 
-        Dim X As Integer = 1
-
         Do
             Dim Nodo As PrvNodo = PrvEnumerator.CurrNodo
             If Nodo.ObjRef.Equals(SearchObject) Then
                 Return PrvEnumerator.CurrNodo
             End If
-            Nodo = Nodo.NextNodo
-            X = X + 1
         Loop While PrvEnumerator.MoveNext()
 
         Return Nothing
