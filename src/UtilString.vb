@@ -11,9 +11,9 @@ Module UtilString
         N = 0
         InGroup = False
         While N < St.Length
-            Dim ST1 As String = St.Substring(N, 1)
+            Dim StChar As String = St.Substring(N, 1)
 
-            If ST1 = " " Then
+            If StChar = " " Then
                 If Not InGroup Then
                     cl.Add(St.Substring(0, N))
                     St = St.Substring(N + 1)
@@ -21,7 +21,7 @@ Module UtilString
                     ' 0.
                     N = -1
                 End If
-            ElseIf ST1 = Chr(34) Then
+            ElseIf StChar = Chr(34) Then
                 InGroup = Not InGroup
             End If
             N = N + 1
@@ -35,14 +35,14 @@ Module UtilString
     ''' One byte per character, taken from Asc.
     ''' </summary>
     Friend Function String2ByteArray(ByVal StInput As String) As Byte()
-        Dim ll() As Char = StInput.ToCharArray
-        Dim bb(ll.Length - 1) As Byte
+        Dim VtChar() As Char = StInput.ToCharArray
+        Dim VtByte(VtChar.Length - 1) As Byte
         Dim A As Integer
-        For A = 0 To ll.Length - 1
-            bb(A) = CByte(Asc(ll(A)))
+        For A = 0 To VtChar.Length - 1
+            VtByte(A) = CByte(Asc(VtChar(A)))
         Next
 
-        Return bb
+        Return VtByte
     End Function
 
     ''' <summary>
@@ -52,15 +52,15 @@ Module UtilString
         If ArrayInput Is Nothing Then Return ""
         If MaxNumByte = -1 Then MaxNumByte = ArrayInput.Length
         If MaxNumByte <= 0 Then Return ""
-        Dim St1 As String = ""
+        Dim StRis As String = ""
         Dim A As Byte
         For Each A In ArrayInput
-            St1 = St1 & Chr(A)
+            StRis = StRis & Chr(A)
             MaxNumByte = MaxNumByte - 1
 
             If MaxNumByte <= 0 Then Exit For
         Next
-        Return St1
+        Return StRis
 
     End Function
     ''' <summary>
@@ -283,23 +283,22 @@ Module UtilString
         Dim i As Integer = 0
         Dim j As Integer = 0
 
-        Dim numMatchStart As Integer = 0
-        Dim numMatchFound As Integer = 0
-        Dim numMatchFound2 As Integer = 0
-        Dim numMatchFound3 As Integer = 0
+        Dim numMatched As Integer = 0
+        Dim inMatchRun As Integer = 0
+        Dim numBreaks As Integer = 0
 
         While (i < StA.Length) And (j < StB.Length)
             If StA(i) = StB(j) Then
                 j += 1
-                numMatchStart += 1
-                numMatchFound2 = 1
+                numMatched += 1
+                inMatchRun = 1
             Else
-                numMatchFound3 += numMatchFound2
-                numMatchFound2 = 0
+                numBreaks += inMatchRun
+                inMatchRun = 0
             End If
             i += 1
         End While
-        StringPatternMatchRate = CByte((numMatchStart / StB.Length) * 100 / (numMatchFound3 + 1))
+        StringPatternMatchRate = CByte((numMatched / StB.Length) * 100 / (numBreaks + 1))
 
     End Function
 End Module
