@@ -107,8 +107,7 @@ Class ClsDirectory
         End If
         ' With no match this returns an empty RecFile: Nome is Nothing, Dimensione 0 and Data the
         ' default date.
-        Dim x As ClsDirectory.RecFile
-        Return x
+        Return New ClsDirectory.RecFile
     End Function
 
     Friend Sub AddFiles(ByVal St As String)
@@ -123,7 +122,7 @@ Class ClsDirectory
                 ' A starts at column 34. It skips the spaces and then the next field, and ends on
                 ' the 1-based column where the 12-character date begins, for example "Mar  7
                 ' 14:05".
-                Dim A As Integer = 4 * 8 + 2
+                Dim A As Integer = 34
                 Do
                     A = A + 1
                 Loop While (Mid(StFile, A, 1) = " ") And (A <= StFile.Length)

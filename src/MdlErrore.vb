@@ -1,5 +1,3 @@
-Imports System.Net.Sockets
-
 Module MdlErrore
     Private StErrore As String = ""
     Private StWarning As String = ""

@@ -182,8 +182,7 @@ Module MdlFile
     End Sub
     Friend Sub FWrite(ByVal ObjFile As System.IO.FileStream, ByVal Dato As Long)
         Dim B As Byte
-        Dim Dato1 As Long, Poten As Long
-        Dim Buf(1) As Byte
+        Dim Poten As Long
 
         'scrive 1 long
         Poten = 2 ^ 32

@@ -28,7 +28,6 @@ Module MdlUIF
 
     Friend Function GetUIF(ByVal SrcFile As System.IO.FileStream, ByRef Nome As String, ByRef Valore As String, Optional ByVal ScramblePassword As String = "") As Boolean
         Dim Dato As Byte, Lung As Long, St As String
-        Dim VByte(0) As Byte
 
         Nome = "" : St = ""
         If FRead1(SrcFile, Dato) = 0 Then Return True
@@ -70,7 +69,6 @@ Module MdlUIF
     'Legge una linea da un file UIF (senza legare categorie, stringhe lunghe o password)
     Friend Function GetUIFText(ByVal SrcFile As System.IO.FileStream, ByRef Nome As String, ByRef Valore As String, Optional ByVal ScramblePassword As String = "") As Boolean
         Dim Dato As Byte
-        Dim VByte(0) As Byte
 
 
         Nome = "" : Dim St As String = ""
